@@ -273,6 +273,7 @@ Partial Public Class logins_forms_temppincode
     End Sub
 
     Protected Sub Timer3_Tick(ByVal sender As Object, ByVal e As EventArgs) Handles Timer3.Tick
+        Timer3.Enabled = False
         Timer1.Enabled = True
     End Sub
 
