@@ -1,8 +1,3 @@
-Imports System.IO
-Imports System.Net
-Imports System.Net.Http
-Imports System.Text.RegularExpressions
-
 ''' <summary>Drives the started site over HTTP as a browser would: it keeps the cookies, reads redirects and posts the page back.</summary>
 Public Class Browser
 

@@ -1,5 +1,3 @@
-Imports Xunit
-
 ' The jobs of the Temporary Pin Code page, against the site that ./start runs (one class: the tests share the mail log, in turn).
 Public Class TempPinCodeTests
 

@@ -1,8 +1,5 @@
 ' Stand-in for the commercial Telerik control suite (not served by any registry): only the controls and
 ' members that the Temporary Pin Code page uses, on top of ASP.NET's own controls.
-Imports System.Web
-Imports System.Web.UI
-
 Namespace Telerik.Web.UI
 
     ''' <summary>Holds the head's content; plain child controls here.</summary>
