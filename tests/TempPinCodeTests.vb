@@ -51,6 +51,7 @@ Public Class TempPinCodeTests
         Assert.Contains("Status: Pin Code cannot be blank.", Alice.Page)
         Alice.PostBack("LogonButton", "wrong")
         Assert.Contains("Status: Incorrect Pin Code", Alice.Page)
+        Assert.Contains("{""enabled"":true,""interval"":60000,""uniqueID"":""Timer1""}", Alice.Page)
         Alice.PostBack("LogonButton", "wrong")
         Assert.Null(Alice.Location)
         Alice.PostBack("LogonButton", "wrong")

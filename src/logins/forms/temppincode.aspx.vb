@@ -236,6 +236,7 @@ Partial Public Class logins_forms_temppincode
                 Session.Item("HomePage_Records") = Nothing
                 StatusLabel.Text = "Status: Incorrect Pin Code"
                 StatusLabel.ForeColor = Color.Red
+                Timer1.Enabled = True
 
                 Passwordstate.Authenticate.SendFailedLoginAttemptAlert(Session.Item("UserID"), "Temporary Pin Code")
 
