@@ -32,6 +32,11 @@ Public Class Browser
         Page = Response.Content.ReadAsStringAsync().Result
     End Sub
 
+    ''' <summary>Runs a statement on the started database, as the README's mariadb command does.</summary>
+    Public Shared Sub Sql(ByVal Statement As String)
+        Process.Start("mariadb", {"--socket=" & Path.Combine(AppContext.BaseDirectory, "../../../../.run/db.sock"), "-uroot", "security", "-e", Statement}).WaitForExit()
+    End Sub
+
     ''' <summary>The pin of the latest mail to the address that the start command's mail server printed.</summary>
     Public Shared Function MailedPin(ByVal Address As String) As String
         Dim Log As String = File.ReadAllText(Path.Combine(AppContext.BaseDirectory, "../../../../.run/mail.log"))

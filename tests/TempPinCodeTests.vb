@@ -74,6 +74,18 @@ Public Class TempPinCodeTests
         Assert.Contains("1</span> minute before", Alice.Page)
         Alice.PostBack("Timer1")
         Assert.Equal("/loggedout.aspx", Alice.Location)
+
+        ' A pin of one minute, typed in after that minute with no ticks in between, logs out too.
+        Browser.Sql("UPDATE SystemSettings SET TempPinCodeExpires = 1")
+        Try
+            Alice = New Browser("alice")
+        Finally
+            Browser.Sql("UPDATE SystemSettings SET TempPinCodeExpires = 5")
+        End Try
+        Alice.PostBack("Timer2")
+        Task.Delay(61000).Wait()
+        Alice.PostBack("LogonButton", Browser.MailedPin("alice@example.com"))
+        Assert.Equal("/loggedout.aspx", Alice.Location)
     End Sub
 
 End Class

@@ -142,6 +142,7 @@ Partial Public Class logins_forms_temppincode
 
             ' Send the email
             objSmtpClient.Send(objSmtpMail)
+            Session.Item("TemporaryPinCodeExpiresAt") = Now.AddMinutes(CInt(Session.Item("TempPinCodeExpires")))
 
             objSmtpMail.Dispose()
             objSmtpClient.Dispose()
@@ -213,6 +214,12 @@ Partial Public Class logins_forms_temppincode
             Timer1.Enabled = True
         Else
             If Session.Item("TemporaryPinCode").ToString() = PinCode.Text Then
+
+                If Now > Session.Item("TemporaryPinCodeExpiresAt") Then
+                    ' Pin number has expired
+                    Session.Item("TemporaryPinCode") = ""
+                    Response.Redirect("/loggedout.aspx")
+                End If
 
                 Passwordstate.SystemSetting.QuerySystemSettings()
 
