@@ -78,10 +78,11 @@ Partial Public Class logins_forms_temppincode
         Dim MailTo As String = ""
         Timer2.Enabled = False
 
+        Dim objSmtpMail As MailMessage = Nothing
+        Dim objSmtpClient As SmtpClient = Nothing
+
         Try
 
-            Dim objSmtpMail As MailMessage
-            Dim objSmtpClient As SmtpClient
             Dim strBody As String
 
             ' Generate temporary pin code
@@ -144,9 +145,6 @@ Partial Public Class logins_forms_temppincode
             objSmtpClient.Send(objSmtpMail)
             Session.Item("TemporaryPinCodeExpiresAt") = Now.AddMinutes(CInt(Session.Item("TempPinCodeExpires")))
 
-            objSmtpMail.Dispose()
-            objSmtpClient.Dispose()
-
             If Session.Item("PinExpiresIn") = "1" Then
                 StatusLabel.Text = "You have <span style=""font-weight: 700; color: #CC0033;"">" & Session.Item("PinExpiresIn") & "</span> minute before the temporary Pin Code expires, at which time you will be logged out."
             Else
@@ -158,6 +156,9 @@ Partial Public Class logins_forms_temppincode
         Catch ex As Exception
             Passwordstate.Common.AddDebugInfoDataNoRedirect("General Error", "Error Code = " & ex.Message.ToString() & ", StackTrace = " & ex.StackTrace.ToString(), "Error")
             RadAjaxManager1.Alert("There is an issue sending emails from Passwordstate. Please ask your Passwordstate Security Administrator(s) if the email settings on the screen Administration -> Passwordstate Administration -> System Settings are correct.")
+        Finally
+            If objSmtpMail IsNot Nothing Then objSmtpMail.Dispose()
+            If objSmtpClient IsNot Nothing Then objSmtpClient.Dispose()
         End Try
 
     End Sub
@@ -213,7 +214,7 @@ Partial Public Class logins_forms_temppincode
             StatusLabel.ForeColor = Color.Red
             Timer1.Enabled = True
         Else
-            If Session.Item("TemporaryPinCode").ToString() = PinCode.Text Then
+            If CStr(Session.Item("TemporaryPinCode")) = PinCode.Text Then
 
                 If Now > Session.Item("TemporaryPinCodeExpiresAt") Then
                     ' Pin number has expired
