@@ -2,6 +2,7 @@
 Public Class Browser
 
     Private Const PinPage As String = "/logins/forms/temppincode.aspx"
+    Private Shared ReadOnly RunFolder As String = Path.Combine(AppContext.BaseDirectory, "../../../../.run")
     Private ReadOnly Client As New HttpClient(New HttpClientHandler With {.AllowAutoRedirect = False, .CookieContainer = New CookieContainer()}) With {.BaseAddress = New Uri("http://127.0.0.1:8080")}
     Public Page As String
     Public Location As String
@@ -34,12 +35,12 @@ Public Class Browser
 
     ''' <summary>Runs a statement on the started database, as the README's mariadb command does.</summary>
     Public Shared Sub Sql(ByVal Statement As String)
-        Process.Start("mariadb", {"--socket=" & Path.Combine(AppContext.BaseDirectory, "../../../../.run/db.sock"), "-uroot", "security", "-e", Statement}).WaitForExit()
+        Process.Start("mariadb", {"--socket=" & Path.Combine(RunFolder, "db.sock"), "-uroot", "security", "-e", Statement}).WaitForExit()
     End Sub
 
     ''' <summary>The pin of the latest mail to the address that the start command's mail server printed.</summary>
     Public Shared Function MailedPin(ByVal Address As String) As String
-        Dim Log As String = File.ReadAllText(Path.Combine(AppContext.BaseDirectory, "../../../../.run/mail.log"))
+        Dim Log As String = File.ReadAllText(Path.Combine(RunFolder, "mail.log"))
         Dim Mails As MatchCollection = Regex.Matches(Log, "To: " & Regex.Escape(Address) & "\r?\nSubject: Passwordstate Temporary Pin Code - (\S*)")
         Return Mails(Mails.Count - 1).Groups(1).Value
     End Function
