@@ -73,7 +73,6 @@ Partial Public Class logins_forms_temppincode
 
     Public Sub EmailPinCode()
 
-        Dim NewEmailAddress As String = ""
         Dim MailFrom As String = ""
         Dim MailTo As String = ""
         Timer2.Enabled = False
