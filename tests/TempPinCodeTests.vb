@@ -1,4 +1,4 @@
-' The jobs of the Temporary Pin Code page, against the site that ./start runs (one class: the tests share the mail log, in turn).
+' What the Temporary Pin Code page does, against the site that ./start runs (one class: the tests share the mail log, in turn).
 Public Class TempPinCodeTests
 
     Private Const StatusMinutes As String = "</span> minutes before the temporary Pin Code expires"
